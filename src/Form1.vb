@@ -877,10 +877,9 @@ Public Class Form1
 
         Try
             ' A junction touching a pipe wider than the limit is flagged and never receives
-            ' clients. The start-node check uses > and the end-node check uses >=, so a pipe
-            ' exactly at the limit flags only its end node. The stored values are strings compared
-            ' with a Double; a non-numeric diameter raises an exception, shows "1" and closes the
-            ' program.
+            ' clients. Both end checks use >, so a pipe exactly at the limit flags neither end.
+            ' The stored values are strings compared with a Double; a non-numeric diameter raises
+            ' an exception, shows "1" and closes the program.
             For j = 0 To Nodos.GetUpperBound(0)
                 For p = 0 To Tuberias.GetUpperBound(0)
                     If Tuberias(p, 1) > DiamMaximo Then
@@ -893,7 +892,7 @@ Public Class Form1
 
             For j = 0 To Names.GetUpperBound(0)
                 For p = 0 To Tuberias.GetUpperBound(0)
-                    If Tuberias(p, 1) >= DiamMaximo Then
+                    If Tuberias(p, 1) > DiamMaximo Then
                         If Names(j, 0) = Tuberias(p, 5) Then
                             Names(j, 5) = 1
                         End If
