@@ -19,7 +19,7 @@ Public Class Form1
         Dim encabezado As String
 
         ' Column header line printed under [DEMANDS].
-        encabezado = ";Junction" & Chr(9) & "Demand" & Chr(9) & "Pattern" & Chr(9) & "Category" & Chr(10) & Chr(13)
+        encabezado = ";Junction" & Chr(9) & "Demand" & Chr(9) & "Pattern" & Chr(9) & "Category" & Chr(13) & Chr(10)
 
         If Generalingles.Checked Then
             idioma(3) = "Carlos Ibarra say..."
@@ -864,8 +864,13 @@ Public Class Form1
         FileClose(1)
 
         ' Zero or negative means no diameter limit. It becomes 10000, so only pipes above 10000
-        ' block a junction.
-        DiamMaximo = DiamMax.Text
+        ' block a junction. A box that is empty or not a number shows "1" and closes the program.
+        Try
+            DiamMaximo = DiamMax.Text
+        Catch ex As Exception
+            MsgBox("1", MsgBoxStyle.OkOnly, idioma(3))
+            End
+        End Try
 
 
         If DiamMaximo <= 0 Then
@@ -972,8 +977,14 @@ Public Class Form1
             ' The limit is reset for each client and then shrinks to each closer hit, so the loop
             ' ends on the nearest eligible junction within LongMax. The comparison is strict, so
             ' on a tie the lower index wins. A client with nothing strictly closer than LongMax
-            ' keeps "No asignado" and index 0.
-            DistanciaMaxima = LongMax.Text
+            ' keeps "No asignado" and index 0. A box that is empty or not a number shows "3" and
+            ' closes the program.
+            Try
+                DistanciaMaxima = LongMax.Text
+            Catch ex As Exception
+                MsgBox("3", MsgBoxStyle.OkOnly, idioma(3))
+                End
+            End Try
 
             For j = 0 To Names.GetUpperBound(0)
                 If Names(j, 5) = 0 Then
@@ -1028,13 +1039,15 @@ Public Class Form1
 
         Try
 
-            ' nohojQ counts every row copied, assigned or not, the empty last row included.
+            ' nohojQ counts the clients that were given a junction.
             For j = 0 To NewClient.GetUpperBound(0)
                 mQ(j, 0) = NewClient(j, 6)
                 mQ(j, 1) = NewClient(j, 7)
                 mQ(j, 2) = NewClient(j, 8)
                 mQ(j, 3) = NewClient(j, 9)
-                nohojQ = nohojQ + 1
+                If NewClient(j, 6) <> "No asignado" Then
+                    nohojQ = nohojQ + 1
+                End If
             Next
 
         Catch ex As Exception
@@ -1087,17 +1100,20 @@ Public Class Form1
 
             MsgBox(idioma(28) & " " & nohojQ.ToString & " " & idioma(29) & " " & BloquesAs.ToString & " " & idioma(7), MsgBoxStyle.OkOnly, idioma(3))
 
-            textolog = "[DEMANDS] " & Chr(10) & Chr(13)
+            textolog = "[DEMANDS] " & Chr(13) & Chr(10)
 
 
             ' The last row of mQ is the empty one and is left out.
             For j = 0 To (mQ.GetUpperBound(0) - 1)
                 ' Each line holds the junction ID, flow and pattern, then ";" to close the row.
-                lineas = lineas & Chr(10) & Chr(13) & mQ(j, 0).ToString & Chr(9) & mQ(j, 1).ToString & Chr(9) & mQ(j, 2).ToString & Chr(9) & "; " & Chr(10) & Chr(13)
+                ' Clients with no junction get no line.
+                If mQ(j, 0) <> "No asignado" Then
+                    lineas = lineas & Chr(13) & Chr(10) & mQ(j, 0).ToString & Chr(9) & mQ(j, 1).ToString & Chr(9) & mQ(j, 2).ToString & Chr(9) & "; " & Chr(13) & Chr(10)
+                End If
 
             Next
 
-            TextBox3.Text = textolog & Chr(10) & Chr(13) & encabezado & lineas
+            TextBox3.Text = textolog & Chr(13) & Chr(10) & encabezado & lineas
 
         Catch ex As Exception
             MsgBox("7", MsgBoxStyle.OkOnly, idioma(3))

@@ -61,7 +61,6 @@ Public Class Form1Tests
             Assert.Equal({
                 "J1	0.02000	PAT1	; ",
                 "J1	0.02000	PAT1	; ",
-                "No asignado	0.02000	No asignado	; ",
                 "J2	0.50000	PATX	; ",
                 "J3	0.20000	PAT3	; ",
                 "J3	0.02000	PAT3	; ",

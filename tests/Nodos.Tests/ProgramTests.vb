@@ -1,4 +1,5 @@
 Imports System.Diagnostics
+Imports System.IO
 
 ' End stops the whole process, so these tests start the built program as a child process and
 ' use xdotool, as a user's mouse and keyboard, on its windows. A window is found as soon as it is
@@ -61,6 +62,43 @@ Public Class ProgramTests
             ' process ends, so only the end is checked.
             Assert.True(Ends(program, Sub() Xdotool("key Return")))
         End Using
+    End Sub
+
+    ' A box that is not a number ends Assign, after the files have been read, with a stage message
+    ' under Form1's usual caption: the sixth such window, after four count messages and the
+    ' pattern InputBox. Each file dialog is answered once it has been open for a step.
+    <Fact>
+    Sub ABoxThatIsNotANumberWarnsAndEndsTheProgram()
+        Dim files = {Path.GetFullPath("Data/red.inp"), Path.GetFullPath("Data/clientes.txt")}
+        For Each box In {New Point(244, 62), New Point(244, 87)} ' Max Diameter, then Max distance
+            Using program = Process.Start(New ProcessStartInfo("mono", "Nodos.exe") With {.UseShellExecute = False})
+                Dim window = Shows("usuarios a Nodos$", Sub() Return)
+                Assert.NotEqual("", Shows("^Open$",
+                    Sub()
+                        Click(window, box.X, box.Y)
+                        Xdotool("type x")
+                        Click(window, 817, 59)
+                    End Sub))
+                Dim opened = 0, waiting = "", said As New HashSet(Of String)
+                Assert.True(Ends(program,
+                    Sub()
+                        Dim open = Xdotool("search --onlyvisible --name ^Open$")
+                        Dim says = Xdotool("search --onlyvisible --name ""^Carlos Ibarra say...$""")
+                        If open <> "" And open = waiting Then
+                            Xdotool("type """ & files(opened) & """")
+                            Xdotool("key Return")
+                            opened = opened + 1
+                            open = ""
+                        ElseIf says <> "" Then
+                            said.UnionWith(says.Split(vbLf(0)))
+                            Xdotool("key Return")
+                        End If
+                        waiting = open
+                    End Sub))
+                Assert.Equal(2, opened)
+                Assert.Equal(6, said.Count)
+            End Using
+        Next
     End Sub
 
 End Class
