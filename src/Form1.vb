@@ -325,13 +325,10 @@ Public Class Form1
         Dim Names(,) As Object
         ReDim Names(cont, 6)
 
-        Dim Limite As Integer
-        Limite = Names.GetUpperBound(0)
-
         ' Names columns: 0 is the junction ID, 1 is X, 2 is Y, 3 is the second junction field, 4
         ' is the fourth junction field (the pattern, filled in below when empty), and 5 is the
         ' block flag (0 = eligible, 1 = excluded).
-        For p = 0 To Limite
+        For p = 0 To Names.GetUpperBound(0)
             Names(p, 0) = Nodos(p, 0)
             Names(p, 1) = Nodos(p, 6)
             Names(p, 2) = Nodos(p, 7)
@@ -502,13 +499,11 @@ Public Class Form1
         '        3 nodo 1
         '        6 perdidas
         '        7 nodo 2
-        Dim Limites2 As Integer
-        Limites2 = Tuberias.GetUpperBound(0)
 
         ' Column 1 is the fifth pipe field and is compared against the diameter limit. Columns 2
         ' and 5 are the second and third fields, matched against junction IDs as the two ends of
         ' the pipe.
-        For j = 0 To Limites2
+        For j = 0 To Tuberias.GetUpperBound(0)
             Tuberias(j, 0) = Pipes(j, 0)
             Tuberias(j, 1) = Pipes(j, 4)
             Tuberias(j, 2) = Pipes(j, 1)
@@ -681,12 +676,9 @@ Public Class Form1
 
         ReDim bmb(m, 8)
 
-        Dim limite9 As Integer
-        limite9 = bmb.GetUpperBound(0)
-
         ' Only the pump ID and its two end nodes come from the file. Columns 2 and 7 are the ends
         ' used to block junctions; the rest are fixed at "0".
-        For j = 0 To limite9
+        For j = 0 To bmb.GetUpperBound(0)
             bmb(j, 0) = Bombas(j, 0)
             bmb(j, 1) = "0"
             bmb(j, 2) = Bombas(j, 1)
@@ -842,13 +834,10 @@ Public Class Form1
         'Crear =nuevo clientes y patrones default'
         Patron = InputBox(idioma(25), idioma(3), "CVDH")
 
-        Dim Limitando As Integer
-        Limitando = NewClient.GetUpperBound(0)
-
         ' NewClient columns: 0 and 1 both hold the first customer field, 2-3 are the two values
         ' multiplied for the flow, 4-5 are X and Y, 6 is the assigned junction, 7 is the flow, 8
         ' is the pattern and 9 is the junction index.
-        For j = 0 To Limitando
+        For j = 0 To NewClient.GetUpperBound(0)
             NewClient(j, 0) = Clientes(j, 0)
             NewClient(j, 1) = Clientes(j, 0)
             NewClient(j, 2) = Clientes(j, 1)
