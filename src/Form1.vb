@@ -1021,21 +1021,21 @@ Public Class Form1
 
         ReDim mQ(NS, 4)
 
-        Dim nohojQ As Integer
+        Dim ClientesAsignados As Integer
 
-        nohojQ = 0
+        ClientesAsignados = 0
 
 
         Try
 
-            ' nohojQ counts the clients that were given a junction.
+            ' Counts the clients that were given a junction.
             For j = 0 To NewClient.GetUpperBound(0)
                 mQ(j, 0) = NewClient(j, 6)
                 mQ(j, 1) = NewClient(j, 7)
                 mQ(j, 2) = NewClient(j, 8)
                 mQ(j, 3) = NewClient(j, 9)
                 If NewClient(j, 6) <> "No asignado" Then
-                    nohojQ = nohojQ + 1
+                    ClientesAsignados = ClientesAsignados + 1
                 End If
             Next
 
@@ -1087,7 +1087,7 @@ Public Class Form1
 
         Try
 
-            MsgBox(idioma(28) & " " & nohojQ.ToString & " " & idioma(29) & " " & BloquesAs.ToString & " " & idioma(7), MsgBoxStyle.OkOnly, idioma(3))
+            MsgBox(idioma(28) & " " & ClientesAsignados.ToString & " " & idioma(29) & " " & BloquesAs.ToString & " " & idioma(7), MsgBoxStyle.OkOnly, idioma(3))
 
             textolog = "[DEMANDS] " & Chr(13) & Chr(10)
 
